@@ -55,7 +55,7 @@ Public Class Form1
 
             ' The configuration is rewritten between the stop loop and the start loop, so the
             ' wrapper reads the new options when it is started again.
-            StartUmstellungServiceWrapper()
+            ret = StartUmstellungServiceWrapper()
 
             ' A start is attempted for every matching service, also when it could not be stopped.
             For Each deinDienst In ServiceController.GetServices()
@@ -112,7 +112,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub StartUmstellungServiceWrapper()
+    Private Function StartUmstellungServiceWrapper() As Boolean
 
         StatusBox.BackColor = Color.White
 
@@ -212,7 +212,9 @@ Public Class Form1
 
         Next
 
-    End Sub
+        Return ret
+
+    End Function
 
     Private Sub StartUmstellungLocal()
 
@@ -424,7 +426,7 @@ Public Class Form1
             ' red status for the user to read.
             WriteLogFile(StatusBox.Text, False)
 
-            Timer1.Interval = 7500
+            Timer1.Interval = 15000
             Timer1.Start()
 
         Else
