@@ -12,3 +12,4 @@ printf '%s\r\n' 'Set WshShell = CreateObject("WScript.Shell")' 'WshShell.run "ja
 printf '%s\r\n' '[swhandelj]' 'url=jdbc:db://logsrv/swhandel' > "${swhandelj}swhandelj.ini"
 printf '%s\r\n' 'wrapper.java.command=java' '#wrapper.java.additional.1=' > "${conf}wrapper.conf"
 echo 'SWServiceWrapper=Running' > services.txt
+printf '%s\n' 'WinNT://NORDHAFEN Domain' 'WinNT://NORDHAFEN/PC0815 Computer' 'WinNT://NORDHAFEN/PC0816 Computer' 'WinNT://NORDHAFEN/mueller User' > network.txt

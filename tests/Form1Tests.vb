@@ -122,4 +122,19 @@ Public Class Form1Tests
         Assert.Contains("bereits in der run.vbs hinterlegt", form.StatusBox.Text)
     End Sub
 
+    <Fact>
+    Public Sub NwUmstellung_ListsEachDomainWithJustItsComputers()
+        File.WriteAllLines("network.txt", {"WinNT://NORDHAFEN Domain", "WinNT://NORDHAFEN/PC0815 Computer", "WinNT://NORDHAFEN/mueller User", "WinNT://NORDHAFEN/PC0816 Computer", "WinNT://SUEDHAFEN Domain", "WinNT://SUEDHAFEN/PC4711 Computer"})
+        Starten()
+
+        ' Should the click end in its "Error" box, close that box so that the test fails and does not hang.
+        Dim wache As New Timer With {.Interval = 3000, .Enabled = True}
+        AddHandler wache.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form).ToList().ForEach(Sub(f) f.Close())
+        ' Button1 is hidden, so PerformClick would do nothing: raise its Click the way a click does.
+        GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.Button1, {EventArgs.Empty})
+        wache.Dispose()
+
+        Assert.Equal({"NORDHAFEN: PC0815, PC0816", "SUEDHAFEN: PC4711"}, form.TreeView1.Nodes.Cast(Of TreeNode)().Select(Function(d) d.Text & ": " & String.Join(", ", d.Nodes.Cast(Of TreeNode)().Select(Function(c) c.Text))))
+    End Sub
+
 End Class
