@@ -18,11 +18,22 @@ Namespace Global.System.DirectoryServices
             End Get
         End Property
 
+        ' The path one level up: "WinNT:" for a domain, "WinNT://Domain" for an entry of that domain.
+        Private ReadOnly Property Elternpfad As String
+            Get
+                Return Path.Substring(0, Path.LastIndexOf("/"c)).TrimEnd("/"c)
+            End Get
+        End Property
+
         ' The entries one level below this one: the domains below "WinNT:", a domain's members below "WinNT://Domain".
         Public ReadOnly Property Children As DirectoryEntry()
             Get
                 If Not IO.File.Exists(Netzwerk) Then Return New DirectoryEntry() {}
-                Return IO.File.ReadAllLines(Netzwerk).Where(Function(l) l.Contains(" ")).Select(Function(l) New DirectoryEntry With {.Path = l.Substring(0, l.LastIndexOf(" "c)), .SchemaClassName = l.Substring(l.LastIndexOf(" "c) + 1)}).Where(Function(e) e.Path.Substring(0, e.Path.LastIndexOf("/"c)).TrimEnd("/"c) = Path).ToArray()
+                Dim eintraege = From zeile In IO.File.ReadAllLines(Netzwerk)
+                                Let trenner = zeile.LastIndexOf(" "c)
+                                Where trenner >= 0
+                                Select New DirectoryEntry With {.Path = zeile.Substring(0, trenner), .SchemaClassName = zeile.Substring(trenner + 1)}
+                Return eintraege.Where(Function(e) e.Elternpfad = Path).ToArray()
             End Get
         End Property
 
