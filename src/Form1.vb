@@ -40,6 +40,8 @@ Public Class Form1
 
                         Try
                             deinDienst.Stop()
+                            ' Start below fails while the stop is still pending.
+                            deinDienst.WaitForStatus(ServiceControllerStatus.Stopped, TimeSpan.FromSeconds(30))
                         Catch ex As Exception
                             Status("Fehler beim stoppen des Dienstes !")
 
@@ -128,6 +130,11 @@ Public Class Form1
         Status("=====================================================================")
         Status("Beginn der Noverify-Umstellung für SWServiceWrapper")
         Status("=====================================================================")
+
+        If srcdatei Is Nothing Then
+            Status("Fehler: Der Ordner swcjava\klassen\servicewrapper\conf wurde auf keinem Laufwerk gefunden !")
+            Return True
+        End If
 
         Dim dinfo As New DirectoryInfo(srcdatei)
 
@@ -222,8 +229,8 @@ Public Class Form1
         StatusBox.BackColor = Color.White
 
         Dim srcdatei As String
-        ' Set by a failing file in any of the passes; it decides the log name, the colour and
-        ' whether the tool closes itself.
+        ' Set by a missing folder or a failing file in any of the passes; it decides the log name,
+        ' the colour and whether the tool closes itself.
         Dim ret = False
         Dim runvbsPfad As String = Nothing
         srcdatei = Nothing
@@ -238,12 +245,16 @@ Public Class Form1
 
         ' Laufwerk von swhandelj geht los
         '---------------------------------------------------------------------------------
-        Dim dinfo As New DirectoryInfo(srcdatei)
-
-        Dim finfos As FileInfo()
+        Dim finfos As FileInfo() = {}
         Dim finfo As FileInfo
 
-        finfos = dinfo.GetFiles("*.vbs")
+        If srcdatei Is Nothing Then
+            Status("Fehler: Der Ordner swhandelj wurde auf keinem Laufwerk gefunden !")
+            ret = True
+        Else
+            Dim dinfo As New DirectoryInfo(srcdatei)
+            finfos = dinfo.GetFiles("*.vbs")
+        End If
 
         For Each finfo In finfos
             runvbsPfad = srcdatei + finfo.Name
@@ -372,9 +383,9 @@ Public Class Form1
 
                     Status("Der exec-Befehl wird in der  " + runvbsPfad + "hinterlegt ...")
 
-                    ' Replaces every case-sensitive occurrence of "run" anywhere in the file;
-                    ' other spellings such as "Run" or "RUN" stay unchanged.
-                    sharedex = sharedex.Replace("run", "exec")
+                    ' Replaces each case-sensitive call ".run" with ".exec"; "run" inside other
+                    ' words or paths and other spellings such as ".Run" stay unchanged.
+                    sharedex = System.Text.RegularExpressions.Regex.Replace(sharedex, "\.run\b", ".exec")
 
 
                     'Datei schreiben
@@ -643,6 +654,7 @@ Public Class Form1
                 Status("Protokollordner konnte nicht angelegt werden !")
 
                 strdatasrv = "C:\temp\"
+                Directory.CreateDirectory(strdatasrv)
 
                 Status("Es wird versucht unter C:\temp\ das Protokoll abzustellen")
 
@@ -651,7 +663,7 @@ Public Class Form1
         End If
 
         'Datei wird erstellt
-        My.Computer.FileSystem.WriteAllText(strdatasrv + "SWNoverifyUmstellung_" + strErg + "_" + My.Computer.Name + "_" + DateNow.ToString("d", Ci) + ".txt", DateNow.ToString("d", Ci) + " " + (Format(Now(), "hh:mm:ss")) + ":" + strLogname + vbNewLine, True)
+        My.Computer.FileSystem.WriteAllText(strdatasrv + "SWNoverifyUmstellung_" + strErg + "_" + My.Computer.Name + "_" + DateNow.ToString("d", Ci) + ".txt", DateNow.ToString("d", Ci) + " " + (Format(Now(), "HH:mm:ss")) + ":" + strLogname + vbNewLine, True)
         Status("Ein Protokoll wurde unter:" + strdatasrv + "erstellt.")
 
     End Sub

@@ -27,6 +27,11 @@ Public Class Form1Tests
         Return form
     End Function
 
+    ' A folder goes with what it lists; a file leaves its folder listing a name that cannot be read.
+    Private Shared Sub Loeschen(pfad As String)
+        If Directory.Exists(pfad) Then Directory.Delete(pfad, True) Else File.Delete(pfad)
+    End Sub
+
     Private Shared Function Protokoll(ergebnis As String) As String
         Return "\\logsrv\swupdate\protokolle\\SWNoverifyUmstellung_" & ergebnis & "_" & Environment.MachineName & "_" & Date.Today.ToString("dd.MM.yyyy") & ".txt"
     End Function
@@ -73,11 +78,11 @@ Public Class Form1Tests
     <Fact>
     Public Sub UmstellungStarten_RunsLauncherPassAgain()
         Starten()
-        File.WriteAllText(Launcher, "WshShell.run ""javaw.exe -jar neu.jar""")
+        File.WriteAllText(Launcher, "WshShell.run ""javaw.exe -jar runtime\neu.jar""")
 
         form.btnUmstellungStarten.PerformClick()
 
-        Assert.Equal("WshShell.exec ""javaw.exe -noverify -jar neu.jar""", File.ReadAllText(Launcher))
+        Assert.Equal("WshShell.exec ""javaw.exe -noverify -jar runtime\neu.jar""", File.ReadAllText(Launcher))
     End Sub
 
     <Fact>
@@ -87,9 +92,11 @@ Public Class Form1Tests
         Assert.True(form.IsDisposed)
     End Sub
 
-    <Fact>
-    Public Sub Start_UnreadableLauncher_ShowsRedWritesFehlerProtocolAndStaysOpen()
-        File.Delete(Launcher)
+    <Theory>
+    <InlineData(Launcher)>
+    <InlineData("C:\swhandelj\")>
+    Public Sub Start_UnreadableLauncherOrNoFolder_ShowsRedWritesFehlerProtocolAndStaysOpen(fehlt As String)
+        Loeschen(fehlt)
 
         Starten()
 
@@ -99,9 +106,11 @@ Public Class Form1Tests
         Assert.False(form.Timer1.Enabled)
     End Sub
 
-    <Fact>
-    Public Sub Start_UnreadableWrapperConf_ReportsFailureAndLeavesLaunchers()
-        File.Delete(WrapperConf)
+    <Theory>
+    <InlineData(WrapperConf)>
+    <InlineData("C:\swcjava\klassen\servicewrapper\conf\")>
+    Public Sub Start_UnreadableWrapperConfOrNoFolder_ReportsFailureAndLeavesLaunchers(fehlt As String)
+        Loeschen(fehlt)
         Dim launcherVorher = File.ReadAllText(Launcher)
 
         Starten()
