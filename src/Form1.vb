@@ -705,7 +705,7 @@ Public Class Form1
 
 
     Public Shared Function Middle(ByVal str As String, ByVal startchar As String, ByVal endchar As String, ByVal AnzStartchar As Integer) As String
-        Dim startPos As String = str.IndexOf(startchar) + AnzStartchar
+        Dim startPos As Integer = str.IndexOf(startchar) + AnzStartchar
         Dim endPos As Integer = str.LastIndexOf(endchar)
 
         Return str.Substring(startPos, endPos - startPos)
