@@ -500,8 +500,7 @@ Public Class Form1
             bReturn = False
         Else
 
-            Dim attrs As FileInfo = New FileInfo(sFile)
-            Dim datei As FileInfo = attrs
+            Dim datei As FileInfo = New FileInfo(sFile)
 
 
             Try
@@ -688,9 +687,8 @@ Public Class Form1
 
 
             Dim lines() As String = File.ReadAllLines(strPfad)
-            Dim aa As String = lines(1)
 
-            addr = Form1.Middle(aa, "//", "/", 2)
+            addr = Middle(lines(1), "//", "/", 2)
 
 
         Catch
