@@ -118,25 +118,25 @@ Public Class Form1
 
         StatusBox.BackColor = Color.White
 
-        Dim srcdatei As String
+        Dim ordnerPfad As String
         Dim ret = False
-        Dim runvbsPfad As String = Nothing
-        srcdatei = Nothing
+        Dim confPfad As String = Nothing
+        ordnerPfad = Nothing
 
 
-        srcdatei = GetSWServiceWrapperPfad()
+        ordnerPfad = GetSWServiceWrapperPfad()
 
 
         Status("=====================================================================")
         Status("Beginn der Noverify-Umstellung für SWServiceWrapper")
         Status("=====================================================================")
 
-        If srcdatei Is Nothing Then
+        If ordnerPfad Is Nothing Then
             Status("Fehler: Der Ordner swcjava\klassen\servicewrapper\conf wurde auf keinem Laufwerk gefunden !")
             Return True
         End If
 
-        Dim dinfo As New DirectoryInfo(srcdatei)
+        Dim dinfo As New DirectoryInfo(ordnerPfad)
 
         Dim finfos As FileInfo()
         Dim finfo As FileInfo
@@ -145,27 +145,27 @@ Public Class Form1
 
         For Each finfo In finfos
             ' Relies on the trailing backslash from the path function.
-            runvbsPfad = srcdatei + finfo.Name
+            confPfad = ordnerPfad + finfo.Name
 
 
-            Status("Lese " + runvbsPfad + " ein ....")
+            Status("Lese " + confPfad + " ein ....")
 
             Dim noverifyParmeterIstVorhanden As Boolean = False
-            Dim sharedno As String
+            Dim dateiinhalt As String
             Try
                 'Die Datei einlesen
-                Call RemoveWriteProtection(runvbsPfad)
+                Call RemoveWriteProtection(confPfad)
 
-                Using reader As New StreamReader(runvbsPfad)
+                Using reader As New StreamReader(confPfad)
 
-                    sharedno = reader.ReadToEnd()
+                    dateiinhalt = reader.ReadToEnd()
 
 
                     ' Any "-noverify" anywhere in the file counts as present, so files already
                     ' patched are not touched again on a rerun.
-                    If sharedno.Contains("-noverify") Then
+                    If dateiinhalt.Contains("-noverify") Then
 
-                        Status("Der Noverify-Parameter ist bereits in der " + runvbsPfad + " hinterlegt ! [OK]")
+                        Status("Der Noverify-Parameter ist bereits in der " + confPfad + " hinterlegt ! [OK]")
 
                         noverifyParmeterIstVorhanden = True
 
@@ -181,23 +181,23 @@ Public Class Form1
 
                 If noverifyParmeterIstVorhanden = False Then
 
-                    Status("Der Noverify-Parameter wird in der  " + runvbsPfad + "hinterlegt ...")
+                    Status("Der Noverify-Parameter wird in der  " + confPfad + "hinterlegt ...")
 
                     ' Turns the commented first additional Java option into an active -noverify
                     ' option. A file without that exact commented line is written back unchanged
                     ' but still reported as done.
-                    sharedno = sharedno.Replace("#wrapper.java.additional.1=", "wrapper.java.additional.1=-noverify")
+                    dateiinhalt = dateiinhalt.Replace("#wrapper.java.additional.1=", "wrapper.java.additional.1=-noverify")
 
 
                     'Datei schreiben
 
-                    Using writer As New StreamWriter(runvbsPfad, False)
-                        writer.Write(sharedno)
+                    Using writer As New StreamWriter(confPfad, False)
+                        writer.Write(dateiinhalt)
                         writer.Close()
 
                     End Using
 
-                    Status("Der Noverify-Parameter wurde in der " + runvbsPfad + " hinterlegt [OK]")
+                    Status("Der Noverify-Parameter wurde in der " + confPfad + " hinterlegt [OK]")
 
 
                 End If
@@ -228,15 +228,15 @@ Public Class Form1
 
         StatusBox.BackColor = Color.White
 
-        Dim srcdatei As String
+        Dim ordnerPfad As String
         ' Set by a missing folder or a failing file in any of the passes; it decides the log name,
         ' the colour and whether the tool closes itself.
         Dim ret = False
         Dim runvbsPfad As String = Nothing
-        srcdatei = Nothing
+        ordnerPfad = Nothing
 
 
-        srcdatei = getswhandeljpfad()
+        ordnerPfad = getswhandeljpfad()
 
 
         Status("=====================================================================")
@@ -248,32 +248,32 @@ Public Class Form1
         Dim finfos As FileInfo() = {}
         Dim finfo As FileInfo
 
-        If srcdatei Is Nothing Then
+        If ordnerPfad Is Nothing Then
             Status("Fehler: Der Ordner swhandelj wurde auf keinem Laufwerk gefunden !")
             ret = True
         Else
-            Dim dinfo As New DirectoryInfo(srcdatei)
+            Dim dinfo As New DirectoryInfo(ordnerPfad)
             finfos = dinfo.GetFiles("*.vbs")
         End If
 
         For Each finfo In finfos
-            runvbsPfad = srcdatei + finfo.Name
+            runvbsPfad = ordnerPfad + finfo.Name
 
 
             Status("Lese " + runvbsPfad + " ein ....")
 
             Dim noverifyParmeterIstVorhanden As Boolean = False
-            Dim sharedno As String
+            Dim dateiinhalt As String
             Try
                 'Die Datei einlesen
                 Call RemoveWriteProtection(runvbsPfad)
 
                 Using reader As New StreamReader(runvbsPfad)
 
-                    sharedno = reader.ReadToEnd()
+                    dateiinhalt = reader.ReadToEnd()
 
 
-                    If sharedno.Contains("-noverify") Then
+                    If dateiinhalt.Contains("-noverify") Then
 
                         Status("Der Noverify-Parameter ist bereits in der run.vbs hinterlegt ! [OK]")
 
@@ -295,13 +295,13 @@ Public Class Form1
 
                     ' Every "javaw.exe" in the script gets -noverify appended, so each Java start
                     ' in the file is changed.
-                    sharedno = sharedno.Replace("javaw.exe", "javaw.exe -noverify")
+                    dateiinhalt = dateiinhalt.Replace("javaw.exe", "javaw.exe -noverify")
 
 
                     'Datei schreiben
 
                     Using writer As New StreamWriter(runvbsPfad, False)
-                        writer.Write(sharedno)
+                        writer.Write(dateiinhalt)
                         writer.Close()
 
                     End Using
@@ -334,7 +334,7 @@ Public Class Form1
 
         ' Laufwerk von swhandelj geht los
         '---------------------------------------------------------------------------------
-        srcdatei = getswhandeljpfad()
+        ordnerPfad = getswhandeljpfad()
 
         Status("=====================================================================")
         Status("                    Beginn der Execute-Befehl Umstellung")
@@ -343,25 +343,25 @@ Public Class Form1
         ' Reuses the file list from the noverify pass instead of scanning again, and reads each
         ' file from disk, so this pass sees the text as the noverify pass wrote it.
         For Each finfo In finfos
-            runvbsPfad = srcdatei + finfo.Name
+            runvbsPfad = ordnerPfad + finfo.Name
 
 
             Status("Lese " + runvbsPfad + " ein ....")
 
             Dim executeParmeterIstVorhanden As Boolean = False
-            Dim sharedex As String
+            Dim dateiinhalt As String
             Try
                 'Die Datei einlesen
                 Call RemoveWriteProtection(runvbsPfad)
 
                 Using reader As New StreamReader(runvbsPfad)
 
-                    sharedex = reader.ReadToEnd()
+                    dateiinhalt = reader.ReadToEnd()
 
 
                     ' Plain substring test: a file that contains "exec" anywhere counts as already
                     ' switched and is left unchanged, so a second run does not rewrite it again.
-                    If sharedex.Contains("exec") Then
+                    If dateiinhalt.Contains("exec") Then
 
                         Status("Der exec-Befehl ist bereits in der run.vbs hinterlegt ! [OK]")
 
@@ -385,13 +385,13 @@ Public Class Form1
 
                     ' Replaces each case-sensitive call ".run" with ".exec"; "run" inside other
                     ' words or paths and other spellings such as ".Run" stay unchanged.
-                    sharedex = System.Text.RegularExpressions.Regex.Replace(sharedex, "\.run\b", ".exec")
+                    dateiinhalt = System.Text.RegularExpressions.Regex.Replace(dateiinhalt, "\.run\b", ".exec")
 
 
                     'Datei schreiben
 
                     Using writer As New StreamWriter(runvbsPfad, False)
-                        writer.Write(sharedex)
+                        writer.Write(dateiinhalt)
                         writer.Close()
 
                     End Using
