@@ -121,7 +121,6 @@ Public Class Form1
         Dim ordnerPfad As String
         Dim ret = False
         Dim confPfad As String = Nothing
-        ordnerPfad = Nothing
 
 
         ordnerPfad = GetSWServiceWrapperPfad()
@@ -233,7 +232,6 @@ Public Class Form1
         ' the colour and whether the tool closes itself.
         Dim ret = False
         Dim runvbsPfad As String = Nothing
-        ordnerPfad = Nothing
 
 
         ordnerPfad = getswhandeljpfad()
