@@ -721,7 +721,6 @@ Public Class Form1
         Dim computer As DirectoryServices.DirectoryEntry
 
         Dim SchemaClassName As String
-        Dim accounttype As Object
         Dim RootNode As TreeNode
 
         'Objekt deklariern
@@ -730,9 +729,6 @@ Public Class Form1
             'Pfad festlegen
             pc.Path = "WinNT:"
             For Each domain In pc.Children
-
-                'Root node in treeview
-                Dim adsPath As New TreeNode(domain.Name)
 
                 'Name des Objektes in SchemaClassName speichern
                 SchemaClassName = domain.SchemaClassName
@@ -747,7 +743,6 @@ Public Class Form1
 
                         computer = New DirectoryServices.DirectoryEntry
                         computer.Path = "WinNT://" & domain.Name
-                        accounttype = domain.AuthenticationType
                         For Each computer In computer.Children
                             Dim RootNodecpu As TreeNode = New TreeNode(computer.Name)
                             SchemaClassName = computer.SchemaClassName

@@ -10,7 +10,6 @@ Namespace Global.System.DirectoryServices
 
         Public Property Path As String
         Public Property SchemaClassName As String
-        Public Property AuthenticationType As Integer
 
         Public ReadOnly Property Name As String
             Get
